@@ -117,6 +117,7 @@ Public Class MainService
                     ' inserted again. Array.Clear keeps each array's length and sets every slot to
                     ' Nothing.
                     doClearReadArray()
+                    isSyncout_DB01_Started = True
                     DoProcessSetDataFromSource01()
                 End If
             Catch ex As Exception

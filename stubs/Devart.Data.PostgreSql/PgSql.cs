@@ -89,9 +89,6 @@ namespace Devart.Data.PostgreSql
 
     private NpgsqlCommand Build(string sql)
     {
-      // The provider opens a closed connection for the statement.
-      if (Connection.State != ConnectionState.Open)
-        Connection.Open();
       var command = new NpgsqlCommand(sql, Connection.Inner) { CommandTimeout = CommandTimeout };
       foreach (var p in Parameters.Items)
         if (p.Direction == ParameterDirection.Input || p.Direction == ParameterDirection.InputOutput)

@@ -8,13 +8,13 @@ namespace Devart.Common.Design {
 
 		#region Fields
 
-		private readonly _DTE applicationObject;
+		private readonly DTE applicationObject;
 
 		#endregion
 
 		#region Constructors, Destructors
 
-		public VsIde(_DTE dte) {
+		public VsIde(DTE dte) {
 			if (dte == null)
 				throw new ArgumentNullException("dte");
 			applicationObject = dte;
@@ -27,7 +27,7 @@ namespace Devart.Common.Design {
 		/// <summary>
 		/// Null-tolerant counterpart of the constructor: returns null instead of throwing.
 		/// </summary>
-		public static VsIde Create(_DTE dte) {
+		public static VsIde Create(DTE dte) {
 			if (dte != null)
 				return new VsIde(dte);
 			else

@@ -44,7 +44,7 @@ namespace DteHost
       properties.Set("DefaultNamespace", name);
       properties.Set("AssemblyName", name);
       Properties = properties;
-      if (kind == Devart.Common.Design.VsIdeProject.ProjectKindWeb)
+      if (string.Equals(kind, Devart.Common.Design.VsIdeProject.ProjectKindWeb, StringComparison.OrdinalIgnoreCase))
         Object = new WebSite(this);
       else
         Object = new VSProject(this);
@@ -52,7 +52,7 @@ namespace DteHost
 
     public string Name { get; set; }
     public string Kind { get; private set; }
-    public object Object { get; private set; }
+    public object Object { get; set; }
     public EnvDTE.DTE DTE { get; private set; }
     public EnvDTE.ProjectItems ProjectItems { get; private set; }
     public EnvDTE.Properties Properties { get; private set; }

@@ -222,7 +222,7 @@ class Session(socketserver.BaseRequestHandler):
                 else:
                     out += done(more, 0, 0xFF if more else 0xFD)
             except sqlite3.Error as error:
-                out += error_token(50000, str(error)) + done(0x0002)
+                out += error_token(50000, str(error)) + done(0x0000)
                 break
         self.send_message(0x04, out or done(0))
 

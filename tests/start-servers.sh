@@ -16,13 +16,6 @@ if ! listening 3306; then
   (mariadbd --user=root --datadir="$STATE/mariadb" --socket="$STATE/mariadb.sock" --port=3306 \
      --bind-address=127.0.0.1 >"$STATE/mariadb.log" 2>&1 &)
   wait_for 3306
-  mariadb --socket="$STATE/mariadb.sock" -uroot <<'SQL'
-CREATE DATABASE IF NOT EXISTS d2dsync;
-CREATE USER IF NOT EXISTS 'd2dsync'@'localhost' IDENTIFIED BY 'd2dsync';
-CREATE USER IF NOT EXISTS 'd2dsync'@'%' IDENTIFIED BY 'd2dsync';
-GRANT ALL ON d2dsync.* TO 'd2dsync'@'localhost';
-GRANT ALL ON d2dsync.* TO 'd2dsync'@'%';
-SQL
 fi
 
 if ! listening 5432; then
@@ -34,8 +27,18 @@ if ! listening 5432; then
   fi
   su postgres -c "$PGBIN/pg_ctl -D $STATE/pg -l $STATE/pg/server.log -o \"-k $STATE/pg -p 5432 -c listen_addresses=127.0.0.1\" start" >/dev/null
   wait_for 5432
-  PGPASSWORD=postgres psql -h 127.0.0.1 -U postgres -q -c "CREATE USER d2dsync PASSWORD 'd2dsync'" -c "CREATE DATABASE d2dsync OWNER d2dsync" 2>/dev/null || true
 fi
+
+# The user and database, also where a server was already running (as root through its socket).
+MYSQL_SETUP="CREATE DATABASE IF NOT EXISTS d2dsync;
+CREATE USER IF NOT EXISTS 'd2dsync'@'localhost' IDENTIFIED BY 'd2dsync';
+CREATE USER IF NOT EXISTS 'd2dsync'@'%' IDENTIFIED BY 'd2dsync';
+GRANT ALL ON d2dsync.* TO 'd2dsync'@'localhost';
+GRANT ALL ON d2dsync.* TO 'd2dsync'@'%';"
+mariadb --socket="$STATE/mariadb.sock" -uroot -e "$MYSQL_SETUP" 2>/dev/null || mariadb -uroot -e "$MYSQL_SETUP"
+pg() { PGPASSWORD=postgres psql -h 127.0.0.1 -U postgres -qtA -c "$1" 2>/dev/null || su postgres -c "psql -qtA -c \"$1\""; }
+[ "$(pg "SELECT 1 FROM pg_roles WHERE rolname='d2dsync'")" = 1 ] || pg "CREATE USER d2dsync PASSWORD 'd2dsync'"
+[ "$(pg "SELECT 1 FROM pg_database WHERE datname='d2dsync'")" = 1 ] || pg "CREATE DATABASE d2dsync OWNER d2dsync"
 
 if ! listening 1433; then
   (python3 "$HERE/../stubs/sqlserver/sqlserver.py" --data "$STATE/sqlserver" >"$STATE/sqlserver.log" 2>&1 &)

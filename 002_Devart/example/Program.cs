@@ -35,7 +35,7 @@ static class Program
     Type factoryType = packageType.GetCustomAttributes<ProvideServiceAttribute>().First().Service;
     var factory = (DataProviderObjectFactory)Activator.CreateInstance(factoryType, true);
     var support = (DataConnectionSupport)factory.CreateObject(typeof(DataConnectionSupport));
-    support.Site = new DataConnection("PostgreSQL on 127.0.0.1");
+    support.Site = new DataConnection();
     Console.WriteLine("Connection support: " + support.GetType().Name + " for " + ((Microsoft.VisualStudio.Data.AdoDotNet.AdoDotNetConnectionSupport)support).ProviderInvariantName);
     foreach (Type service in new[] { typeof(DataViewSupport), typeof(DataObjectSupport), typeof(DataObjectIdentifierResolver),
       typeof(DataSourceInformation), typeof(DataObjectIdentifierConverter), typeof(DataObjectItemComparer) })

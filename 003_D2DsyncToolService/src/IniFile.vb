@@ -46,7 +46,7 @@ Public Class IniFile
     ''' Returns the section of that name, adding it when there is none.
     ''' </summary>
     Public Function AddSection(ByVal sSection As String) As IniSection
-        Dim section As IniSection = m_sections.Find(Function(s) String.Equals(s.Name, sSection, StringComparison.OrdinalIgnoreCase))
+        Dim section As IniSection = FindSection(sSection)
         If section Is Nothing Then
             section = New IniSection(sSection)
             m_sections.Add(section)
@@ -58,11 +58,15 @@ Public Class IniFile
     ''' Nothing when the section or the key is missing.
     ''' </summary>
     Public Function GetKeyValue(ByVal sSection As String, ByVal sKey As String) As String
-        Dim section As IniSection = m_sections.Find(Function(s) String.Equals(s.Name, sSection, StringComparison.OrdinalIgnoreCase))
+        Dim section As IniSection = FindSection(sSection)
         If section Is Nothing Then Return Nothing
-        Dim key As IniKey = section.Keys.Find(Function(k) String.Equals(k.Name, sKey, StringComparison.OrdinalIgnoreCase))
+        Dim key As IniKey = section.FindKey(sKey)
         If key Is Nothing Then Return Nothing
         Return key.Value
+    End Function
+
+    Private Function FindSection(ByVal sSection As String) As IniSection
+        Return m_sections.Find(Function(s) String.Equals(s.Name, sSection, StringComparison.OrdinalIgnoreCase))
     End Function
 
     Public Class IniSection
@@ -77,12 +81,16 @@ Public Class IniFile
         ''' Returns the key of that name, adding it with an empty value when there is none.
         ''' </summary>
         Public Function AddKey(ByVal sKey As String) As IniKey
-            Dim key As IniKey = Keys.Find(Function(k) String.Equals(k.Name, sKey, StringComparison.OrdinalIgnoreCase))
+            Dim key As IniKey = FindKey(sKey)
             If key Is Nothing Then
                 key = New IniKey(sKey)
                 Keys.Add(key)
             End If
             Return key
+        End Function
+
+        Friend Function FindKey(ByVal sKey As String) As IniKey
+            Return Keys.Find(Function(k) String.Equals(k.Name, sKey, StringComparison.OrdinalIgnoreCase))
         End Function
     End Class
 

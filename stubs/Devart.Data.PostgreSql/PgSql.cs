@@ -131,7 +131,7 @@ namespace Devart.Data.PostgreSql
     public void Dispose() { }
   }
 
-  public class PgSqlDataReader : IDisposable
+  public class PgSqlDataReader
   {
     private readonly NpgsqlDataReader inner;
 
@@ -143,6 +143,5 @@ namespace Devart.Data.PostgreSql
 
     public bool Read() { return inner.Read(); }
     public void Close() { inner.Close(); }
-    public void Dispose() { inner.Dispose(); }
   }
 }

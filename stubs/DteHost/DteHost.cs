@@ -38,7 +38,7 @@ namespace DteHost
       DTE = dte;
       Name = name;
       Kind = kind;
-      ProjectItems = new ProjectItems(this, null);
+      ProjectItems = new ProjectItems(this);
       var properties = new Properties();
       properties.Set("FullPath", folder);
       properties.Set("DefaultNamespace", name);
@@ -47,7 +47,7 @@ namespace DteHost
       if (string.Equals(kind, Devart.Common.Design.VsIdeProject.ProjectKindWeb, StringComparison.OrdinalIgnoreCase))
         Object = new WebSite(this);
       else
-        Object = new VSProject(this);
+        Object = new VSProject();
     }
 
     public string Name { get; set; }
@@ -65,21 +65,14 @@ namespace DteHost
     private readonly List<ProjectItem> items = new List<ProjectItem>();
     private readonly Project project;
 
-    public ProjectItems(Project project, ProjectItem parent)
+    public ProjectItems(Project project)
     {
       this.project = project;
-      Parent = parent;
     }
 
-    public object Parent { get; private set; }
     public int Count { get { return items.Count; } }
 
-    public EnvDTE.ProjectItem Item(object index)
-    {
-      if (index is string)
-        return items.Find(i => i.Name == (string)index);
-      return items[Convert.ToInt32(index) - 1];
-    }
+    public EnvDTE.ProjectItem Item(object index) { return items[Convert.ToInt32(index) - 1]; }
 
     public IEnumerator GetEnumerator() { return items.GetEnumerator(); }
 
@@ -94,7 +87,7 @@ namespace DteHost
       return item;
     }
 
-    public EnvDTE.ProjectItem AddFolder(string Name, string Kind)
+    internal EnvDTE.ProjectItem AddFolder(string Name)
     {
       var item = new ProjectItem(project, this, Name, System.IO.Path.Combine((string)project.Properties.Item("FullPath").Value, Name), Constants.vsProjectItemKindPhysicalFolder);
       items.Add(item);
@@ -116,7 +109,7 @@ namespace DteHost
       this.fileName = fileName;
       Name = name;
       Kind = kind;
-      ProjectItems = new ProjectItems(project, this);
+      ProjectItems = new ProjectItems(project);
       var properties = new Properties();
       properties.Set("BuildAction", fileName.EndsWith(".cs") ? 1 : 2);
       properties.Set("CustomTool", "");
@@ -154,8 +147,6 @@ namespace DteHost
   public class Properties : PropertiesBase, EnvDTE.Properties
   {
     private readonly List<Property> items = new List<Property>();
-
-    public int Count { get { return items.Count; } }
 
     public EnvDTE.Property Item(object index)
     {
@@ -205,13 +196,11 @@ namespace DteHost
   /// <summary>The automation object of a C#, VB or other code project.</summary>
   public class VSProject : VSProjectBase, VSLangProj.VSProject
   {
-    public VSProject(Project project)
+    public VSProject()
     {
-      Project = project;
       References = new References();
     }
 
-    public EnvDTE.Project Project { get; private set; }
     public VSLangProj.References References { get; private set; }
   }
 
@@ -287,7 +276,7 @@ namespace DteHost
 
     public EnvDTE.ProjectItem Add(string path)
     {
-      var folder = new CodeFolder(project.ProjectItems.AddFolder(path, Constants.vsProjectItemKindPhysicalFolder));
+      var folder = new CodeFolder(((ProjectItems)project.ProjectItems).AddFolder(path));
       codeFolders.Add(folder);
       return folder.ProjectItem;
     }

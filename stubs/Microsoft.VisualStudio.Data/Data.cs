@@ -9,12 +9,6 @@ namespace Microsoft.VisualStudio.Data
   /// <summary>The host's open data connection, on which connection support objects are sited.</summary>
   public class DataConnection
   {
-    public DataConnection(string displayName)
-    {
-      DisplayName = displayName;
-    }
-
-    public string DisplayName { get; private set; }
   }
 
   /// <summary>The host creates a provider's DDEX objects through this service.</summary>

@@ -235,13 +235,12 @@ class Server(socketserver.ThreadingMixIn, socketserver.TCPServer):
 def main():
     parser = argparse.ArgumentParser(description='SQL Server stand-in over SQLite')
     parser.add_argument('--data', required=True, help='folder of the SQLite databases, one per catalog')
-    parser.add_argument('--host', default='127.0.0.1')
     parser.add_argument('--port', type=int, default=1433)
     args = parser.parse_args()
     os.makedirs(args.data, exist_ok=True)
-    server = Server((args.host, args.port), Session)
+    server = Server(('127.0.0.1', args.port), Session)
     server.data = args.data
-    print('listening on %s:%d, data in %s' % (args.host, args.port, args.data), flush=True)
+    print('listening on 127.0.0.1:%d, data in %s' % (args.port, args.data), flush=True)
     server.serve_forever()
 
 

@@ -47,7 +47,7 @@ public class DesignTimeTests
     Type factoryType = PackageType.GetCustomAttributes<ProvideServiceAttribute>().First().Service;
     var factory = (DataProviderObjectFactory)Activator.CreateInstance(factoryType, true);
     var support = (DataConnectionSupport)factory.CreateObject(typeof(DataConnectionSupport));
-    var connection = new DataConnection("pg");
+    var connection = new DataConnection();
     support.Site = connection;
 
     foreach (Type cached in new[] { typeof(DataViewSupport), typeof(DataObjectSupport), typeof(DataObjectIdentifierResolver), typeof(DataObjectIdentifierConverter), typeof(DataObjectItemComparer) })

@@ -1,8 +1,9 @@
 Imports System.Security.Cryptography
 
 ''' <summary>
-''' Triple DES over UTF-16 text, Base64 in config.ini. The key and the IV are the first 24 and 8
-''' bytes of the SHA-1 hash of the password given to New.
+''' Triple DES over UTF-16 text, Base64 in config.ini. The key is the SHA-1 hash of the UTF-16
+''' password given to New, padded with zero bytes to 24 bytes; the IV is the first 8 bytes of the
+''' SHA-1 hash of an empty string.
 ''' </summary>
 Public NotInheritable Class SecurityClass
     Private ReadOnly TripleDes As New TripleDESCryptoServiceProvider

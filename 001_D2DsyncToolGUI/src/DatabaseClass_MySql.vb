@@ -57,10 +57,11 @@ Public Class DatabaseClass_MySql
     End Property
 
     Public Function Global_InsertReturnSTATUS(ByVal LOCsqlStat_For_Insert As String) As Boolean
-        ' This does not open the connection, so it needs the connection to be open already. It is
-        ' closed afterwards whether the statement succeeds or fails.
+        ' This opens the connection when it is not open. It is closed afterwards whether the
+        ' statement succeeds or fails.
         Dim objCommand As New MySqlClient.MySqlCommand(LOCsqlStat_For_Insert, conn)
         Try
+            If conn.State <> ConnectionState.Open Then conn.Open()
             objCommand.ExecuteNonQuery()
             conn.Close()
             Global_InsertReturnSTATUS = True
@@ -76,6 +77,7 @@ Public Class DatabaseClass_MySql
         Dim objCommand As New MySqlClient.MySqlCommand(LOCsqlStat_For_Insert, conn)
 
         Try
+            If conn.State <> ConnectionState.Open Then conn.Open()
             objCommand.ExecuteNonQuery()
             conn.Close()
             Global_ExecuteNonQueryReturnSTATUS = True
@@ -106,6 +108,7 @@ Public Class DatabaseClass_MySql
     Public Function Global_UpdateReturnSTATUS(ByVal LOCsqlStat_For_Update As String) As Boolean
         Dim objCommand As New MySqlClient.MySqlCommand(LOCsqlStat_For_Update, conn)
         Try
+            If conn.State <> ConnectionState.Open Then conn.Open()
             objCommand.ExecuteNonQuery()
             conn.Close()
             Global_UpdateReturnSTATUS = True
@@ -119,20 +122,13 @@ Public Class DatabaseClass_MySql
 
     Public Function Global_InsertReturnIDENTITY(ByVal LOCsqlStat_For_Insert As String, ByVal locsqlReturn As String) As Int32
 
-        ' With an empty locsqlReturn the statement runs unchanged. Otherwise, for example, "INSERT
-        ' INTO t (a) VALUES (1)" with "id" becomes "INSERT INTO t (a) VALUES (1) RETURNING id INTO
-        ' :id".
-        If locsqlReturn <> "" Then LOCsqlStat_For_Insert = LOCsqlStat_For_Insert & " RETURNING " & locsqlReturn & " INTO :id"
-
+        ' MySQL takes no RETURNING clause, so the statement runs as given whatever locsqlReturn
+        ' names, and the new identity is the command's LastInsertedId.
         Dim objCommand As New MySqlClient.MySqlCommand(LOCsqlStat_For_Insert, conn)
         Try
-            Dim objParam As New MySqlParameter
-            objParam.ParameterName = "id"
-            objParam.DbType = DbType.Int16
-            objParam.Direction = ParameterDirection.ReturnValue
-            objCommand.Parameters.Add(objParam)
+            If conn.State <> ConnectionState.Open Then conn.Open()
             objCommand.ExecuteNonQuery()
-            Global_InsertReturnIDENTITY = Convert.ToInt32(objCommand.Parameters("id").Value)
+            Global_InsertReturnIDENTITY = Convert.ToInt32(objCommand.LastInsertedId)
             Dim RetVAL = Global_InsertReturnIDENTITY
             conn.Close()
             Global_InsertReturnIDENTITY = RetVAL
@@ -150,6 +146,8 @@ Public Class DatabaseClass_MySql
         Dim MyDataReader As MySqlDataReader
         Dim MYSQL As New MySqlCommand
         Dim ret_value As Int64 = 0
+
+        If conn.State <> ConnectionState.Open Then conn.Open()
 
         MYSQL.Connection = conn
         MYSQL.CommandText = loc_strSQL
@@ -267,8 +265,9 @@ Public Class DatabaseClass_MySql
                     End If
                     MaxRowCheck = MaxRowCheck + 1
                 Else
-                    ' A null value stops the read and returns the values collected so far, without
-                    ' closing the reader or the connection.
+                    ' A null value stops the read and returns the values collected so far.
+                    MyDataReader.Close()
+                    conn.Close()
                     GET_ValueFromTable_List_Numbers = ret_value
                     Exit Function
                 End If
@@ -300,6 +299,8 @@ Public Class DatabaseClass_MySql
 
 
         Dim MYSQL As New MySqlCommand
+        If conn.State <> ConnectionState.Open Then conn.Open()
+
         MYSQL.Connection = conn
         MYSQL.CommandText = loc_strSQL
 
@@ -341,6 +342,8 @@ Public Class DatabaseClass_MySql
         Dim ret_value As String = CStr(Date.Now)
 
 
+        If conn.State <> ConnectionState.Open Then conn.Open()
+
         MYSQL.Connection = conn
         MYSQL.CommandText = loc_strSQL
         MyDataReader = MYSQL.ExecuteReader
@@ -367,12 +370,12 @@ Public Class DatabaseClass_MySql
     Public Function Global_DeleteReturnTrueFalse(ByVal LOCsqlStat_For_Delete As String) As Boolean
         Dim objCommand As New MySqlClient.MySqlCommand(LOCsqlStat_For_Delete, conn)
         Try
+            If conn.State <> ConnectionState.Open Then conn.Open()
             objCommand.ExecuteNonQuery()
             conn.Close()
             Global_DeleteReturnTrueFalse = True
         Catch ex As Exception
-            ' Unlike the other statement methods, a failure here does not update
-            ' isConnOpen_ErrorMsg.
+            locVer_isDatabaseConnected_ErrorMsg = Err.Description
             conn.Close()
             Global_DeleteReturnTrueFalse = False
         End Try
@@ -449,7 +452,8 @@ Public Class DatabaseClass_MySql
         MYSQL.CommandText = loc_strSQL
 
         Try
-            MYSQL.ExecuteReader()
+            If conn.State <> ConnectionState.Open Then conn.Open()
+            MYSQL.ExecuteReader().Close()
         Catch ex As Exception
             locVer_isDatabaseConnected_ErrorMsg = Err.Description
             GET_isTableExist = False

@@ -2,8 +2,7 @@ Imports System.Data.OleDb
 
 ''' <summary>
 ''' Wraps one OleDbConnection that is opened in the constructor. Most methods close it when they
-''' finish, and only the String, List_Numbers and String_FromLoop readers open it again, so the
-''' order of calls decides whether the other methods find it open.
+''' finish, and every method opens it again when it is not open.
 ''' </summary>
 Public Class DatabaseClass_OLE
 
@@ -47,9 +46,9 @@ Public Class DatabaseClass_OLE
         End Set
     End Property
     ''' <summary>
-    ''' Holds the last error text from the constructor, the insert, update and non-query methods,
-    ''' the identity insert and GET_isTableExist; the other methods leave it unchanged. Assigning to
-    ''' it does nothing.
+    ''' Holds the last error text from the constructor, the insert, update, delete and non-query
+    ''' methods, the identity insert and GET_isTableExist; the other methods leave it unchanged.
+    ''' Assigning to it does nothing.
     ''' </summary>
     Property isConnOpen_ErrorMsg() As String
         Get
@@ -87,11 +86,12 @@ Public Class DatabaseClass_OLE
     Function Global_InsertReturnSTATUS(ByVal LOCsqlStat_For_Insert As String) As Boolean
         'RETURN TRUE IF INSERT-OK
         Dim loc_Command As Data.OleDb.OleDbCommand
-        ' This does not open conn, and it closes conn on both paths. A second call only succeeds
-        ' if a reader method has opened conn again in between; otherwise ExecuteNonQuery throws
-        ' and this returns False.
+        ' This opens conn when it is not open, and it closes conn on both paths.
         loc_Command = New Data.OleDb.OleDbCommand(LOCsqlStat_For_Insert, conn)
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             loc_Command.ExecuteNonQuery()
             conn.Close()
             Return True
@@ -108,6 +108,9 @@ Public Class DatabaseClass_OLE
         ' Same open/close rule as Global_InsertReturnSTATUS.
         loc_Command = New Data.OleDb.OleDbCommand(LOCsqlStat_For_Insert, conn)
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             loc_Command.ExecuteNonQuery()
             conn.Close()
             Return True
@@ -136,6 +139,9 @@ Public Class DatabaseClass_OLE
         ' Same open/close rule as Global_InsertReturnSTATUS.
         loc_Command = New Data.OleDb.OleDbCommand(LOCsqlStat_For_Update, conn)
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             loc_Command.ExecuteNonQuery()
             conn.Close()
             Return True
@@ -162,10 +168,13 @@ Public Class DatabaseClass_OLE
         Dim cmd As Data.OleDb.OleDbCommand
         cmd = New Data.OleDb.OleDbCommand(LOCsqlStat_For_Insert, conn)
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             Dim pNewID As New Data.OleDb.OleDbParameter()
             pNewID.ParameterName = "id"
             pNewID.OleDbType = Data.OleDb.OleDbType.Integer
-            pNewID.Direction = Data.ParameterDirection.ReturnValue
+            pNewID.Direction = Data.ParameterDirection.Output
             cmd.Parameters.Add(pNewID)
             cmd.ExecuteNonQuery()
 
@@ -196,8 +205,10 @@ Public Class DatabaseClass_OLE
         oleCmd.Connection = conn
         oleCmd.CommandText = loc_strSQL
 
-        ' This is outside the Try, so a failing query or a closed conn throws to the caller. This
-        ' method does not open conn.
+        ' This is outside the Try, so a failing query throws to the caller.
+        If conn.State <> ConnectionState.Open Then
+            conn.Open()
+        End If
         GET_MemberRecord = oleCmd.ExecuteReader
         Try
             While GET_MemberRecord.Read()
@@ -304,8 +315,9 @@ Public Class DatabaseClass_OLE
                     End If
                     counter = counter + 1
                 Else
-                    ' A DBNull row ends the list here and returns what was gathered so far,
-                    ' leaving the reader and conn open.
+                    ' A DBNull row ends the list here and returns what was gathered so far.
+                    GET_MemberRecord.Close()
+                    conn.Close()
                     Return loc_Return 'exit the entire function now
                 End If
             End While
@@ -337,7 +349,10 @@ Public Class DatabaseClass_OLE
         oleCmd.Connection = conn
         oleCmd.CommandText = loc_strSQL
         ' This is outside the Try, so a failing query throws to the caller. The reader is never
-        ' closed, and conn is not opened here.
+        ' closed.
+        If conn.State <> ConnectionState.Open Then
+            conn.Open()
+        End If
         GET_MemberRecord = oleCmd.ExecuteReader
         Try
             ' Every row overwrites the result, so the last row wins, not the first.
@@ -374,6 +389,9 @@ Public Class DatabaseClass_OLE
         oleCmd.CommandText = loc_strSQL
         ' This is outside the Try, so a failing query throws to the caller. The reader is never
         ' closed.
+        If conn.State <> ConnectionState.Open Then
+            conn.Open()
+        End If
         GET_MemberRecord = oleCmd.ExecuteReader
         Try
             While GET_MemberRecord.Read()
@@ -398,10 +416,14 @@ Public Class DatabaseClass_OLE
         Dim loc_Command As Data.OleDb.OleDbCommand
         loc_Command = New Data.OleDb.OleDbCommand(LOCsqlStat_For_Delete, conn)
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             loc_Command.ExecuteNonQuery()
             conn.Close()
             Return True
         Catch ex As Exception
+            locVer_isDatabaseConnected_ErrorMsg = Err.Description
             conn.Close()
             Return False
         End Try
@@ -474,9 +496,11 @@ Public Class DatabaseClass_OLE
         oleCmd.Connection = conn
         oleCmd.CommandText = loc_strSQL
         Try
-            ' Any exception counts as "table missing", including a closed conn. The reader opened
-            ' on success is never closed.
-            oleCmd.ExecuteReader()
+            ' Any exception counts as "table missing", including a failed open of conn.
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
+            oleCmd.ExecuteReader().Close()
         Catch ex As Exception
             'basically any error means table not exist or eror....
             locVer_isDatabaseConnected_ErrorMsg = Err.Description

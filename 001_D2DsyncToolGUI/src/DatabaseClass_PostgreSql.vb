@@ -5,7 +5,7 @@ Imports Devart.Data.PostgreSql
 
 ''' <summary>
 ''' Wraps one PostgreSQL connection shared by every method. Each statement runner closes it after
-''' use, and the string and list readers reopen it when it is not open.
+''' use, and every method reopens it when it is not open.
 ''' </summary>
 Public Class DatabaseClass_PostgreSql
     Protected SQLConnect As String
@@ -70,6 +70,9 @@ Public Class DatabaseClass_PostgreSql
         Dim cmd As PgSqlCommand = New PgSqlCommand(LOCsqlStat_For_Insert, conn)
 
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             cmd.ExecuteNonQuery()
             conn.Close()
             Return True
@@ -84,6 +87,9 @@ Public Class DatabaseClass_PostgreSql
         Dim cmd As PgSqlCommand = New PgSqlCommand(LOCsqlStat_For_Insert, conn)
 
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             cmd.ExecuteNonQuery()
             conn.Close()
             Return True
@@ -107,6 +113,9 @@ Public Class DatabaseClass_PostgreSql
     Public Function Global_UpdateReturnSTATUS(LOCsqlStat_For_Update As String) As Boolean
         Dim cmd As PgSqlCommand = New PgSqlCommand(LOCsqlStat_For_Update, conn)
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             cmd.ExecuteNonQuery()
             conn.Close()
             Return True
@@ -132,11 +141,14 @@ Public Class DatabaseClass_PostgreSql
         Dim command As PgSqlCommand = New PgSqlCommand(LOCsqlStat_For_Insert, conn)
 
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             Dim parameter As PgSqlParameter
             parameter = New PgSqlParameter
             parameter.ParameterName = "id" 'seems like doesnt need to have the :
-            parameter.DbType = DbType.Int16
-            parameter.Direction = ParameterDirection.ReturnValue
+            parameter.DbType = DbType.Int32
+            parameter.Direction = ParameterDirection.Output
             command.Parameters.Add(parameter)
 
             command.ExecuteNonQuery()
@@ -162,6 +174,10 @@ Public Class DatabaseClass_PostgreSql
 
         Dim Cmd As New PgSqlCommand
         Dim ret As PgSqlDataReader
+
+        If conn.State <> ConnectionState.Open Then
+            conn.Open()
+        End If
 
         Cmd.Connection = conn
         Cmd.CommandText = loc_strSQL
@@ -273,6 +289,8 @@ Public Class DatabaseClass_PostgreSql
                 Else
                     ' The first NULL stops reading, and only the values collected before it are
                     ' returned.
+                    ret.Close()
+                    conn.Close()
                     Return Value
                 End If
             End While
@@ -302,6 +320,10 @@ Public Class DatabaseClass_PostgreSql
 
         Dim Cmd As New PgSqlCommand
         Dim ret As PgSqlDataReader
+
+        If conn.State <> ConnectionState.Open Then
+            conn.Open()
+        End If
 
         Cmd.Connection = conn
         Cmd.CommandText = loc_strSQL
@@ -337,6 +359,10 @@ Public Class DatabaseClass_PostgreSql
         Dim Cmd As New PgSqlCommand
         Dim ret As PgSqlDataReader
 
+        If conn.State <> ConnectionState.Open Then
+            conn.Open()
+        End If
+
         Cmd.Connection = conn
         Cmd.CommandText = loc_strSQL
         ret = Cmd.ExecuteReader()
@@ -361,10 +387,14 @@ Public Class DatabaseClass_PostgreSql
         Dim cmd As PgSqlCommand = New PgSqlCommand(LOCsqlStat_For_Delete, conn)
 
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             cmd.ExecuteNonQuery()
             conn.Close()
             Return True
         Catch ex As Exception
+            locVer_isDatabaseConnected_ErrorMsg = Err.Description
             conn.Close()
             Return False
         End Try
@@ -436,7 +466,11 @@ Public Class DatabaseClass_PostgreSql
         Cmd.Connection = conn
         Cmd.CommandText = loc_strSQL
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             ret = Cmd.ExecuteReader()
+            ret.Close()
         Catch ex As Exception
             locVer_isDatabaseConnected_ErrorMsg = Err.Description
             Return False

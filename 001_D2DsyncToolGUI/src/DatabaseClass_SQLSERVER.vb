@@ -7,8 +7,7 @@ Imports System.Data.SqlTypes
 
 ''' <summary>
 ''' Wraps one SqlConnection that the constructor opens. The statement methods close it after each
-''' call. The String, List_Numbers and String_FromLoop lookups reopen it when it is closed; the
-''' other lookups expect it to be open.
+''' call, and every method reopens it when it is closed.
 ''' </summary>
 Public Class DatabaseClass_SQLSERVER
 
@@ -73,6 +72,9 @@ Public Class DatabaseClass_SQLSERVER
     Public Function Global_InsertReturnSTATUS(ByVal LOCsqlStat_For_Insert As String) As Boolean
         Dim MyCommand = New SqlCommand(LOCsqlStat_For_Insert, conn)
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             MyCommand.ExecuteNonQuery()
             conn.Close()
             Global_InsertReturnSTATUS = True
@@ -86,6 +88,9 @@ Public Class DatabaseClass_SQLSERVER
     Public Function Global_ExecuteNonQueryReturnSTATUS(ByVal LOCsqlStat_For_Insert As String) As Boolean
         Dim MyCommand = New SqlCommand(LOCsqlStat_For_Insert, conn)
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             MyCommand.ExecuteNonQuery()
             conn.Close()
             Global_ExecuteNonQueryReturnSTATUS = True
@@ -114,6 +119,9 @@ Public Class DatabaseClass_SQLSERVER
     Public Function Global_UpdateReturnSTATUS(ByVal LOCsqlStat_For_Update As String) As Boolean
         Dim MyCommand = New SqlCommand(LOCsqlStat_For_Update, conn)
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             MyCommand.ExecuteNonQuery()
             conn.Close()
             Global_UpdateReturnSTATUS = True
@@ -125,13 +133,14 @@ Public Class DatabaseClass_SQLSERVER
     End Function
 
     Public Function Global_InsertReturnIDENTITY(ByVal LOCsqlStat_For_Insert As String, ByVal locsqlReturn As String) As Integer
-        If locsqlReturn <> "" Then
-            LOCsqlStat_For_Insert = LOCsqlStat_For_Insert & " RETURNING " & locsqlReturn & " INTO :id"
-        End If
-
+        ' SQL Server takes no RETURNING clause, so the statement runs as given whatever locsqlReturn
+        ' names, and the new identity is read with @@Identity below.
         Dim MyCommand = New SqlCommand(LOCsqlStat_For_Insert, conn)
 
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             MyCommand.ExecuteNonQuery()
 
             Dim locStr_sql As String
@@ -164,7 +173,10 @@ Public Class DatabaseClass_SQLSERVER
         MyCommand.Connection = conn
         MyCommand.CommandText = loc_strSQL
         ' ExecuteReader is outside the Try, so a failing query throws to the caller instead of
-        ' returning 0. The connection must already be open.
+        ' returning 0.
+        If conn.State <> ConnectionState.Open Then
+            conn.Open()
+        End If
         Dim reader As SqlDataReader = MyCommand.ExecuteReader()
 
         Try
@@ -279,6 +291,8 @@ Public Class DatabaseClass_SQLSERVER
 
                     Savepoint = Savepoint + 1
                 Else
+                    reader.Close()
+                    conn.Close()
                     GET_ValueFromTable_List_Numbers = ReturnAsLoop
                     Exit Function
                 End If
@@ -309,6 +323,9 @@ Public Class DatabaseClass_SQLSERVER
         MyCommand.Connection = conn
         MyCommand.CommandText = loc_strSQL
 
+        If conn.State <> ConnectionState.Open Then
+            conn.Open()
+        End If
         Dim reader As SqlDataReader = MyCommand.ExecuteReader()
 
         Try
@@ -344,6 +361,9 @@ Public Class DatabaseClass_SQLSERVER
         MyCommand.Connection = conn
         MyCommand.CommandText = loc_strSQL
 
+        If conn.State <> ConnectionState.Open Then
+            conn.Open()
+        End If
         Dim reader As SqlDataReader = MyCommand.ExecuteReader()
 
         Try
@@ -364,17 +384,18 @@ Public Class DatabaseClass_SQLSERVER
         End Try
     End Function
 
-    ''' <summary>
-    ''' Unlike the other statement methods, a failure here does not set isConnOpen_ErrorMsg.
-    ''' </summary>
     Public Function Global_DeleteReturnTrueFalse(ByVal LOCsqlStat_For_Delete As String) As Boolean
         Dim MyCommand = New SqlCommand(LOCsqlStat_For_Delete, conn)
 
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             MyCommand.ExecuteNonQuery()
             conn.Close()
             Global_DeleteReturnTrueFalse = True
         Catch ex As Exception
+            locVer_isDatabaseConnected_ErrorMsg = Err.Description
             conn.Close()
             Global_DeleteReturnTrueFalse = False
         End Try
@@ -452,7 +473,11 @@ Public Class DatabaseClass_SQLSERVER
         MyCommand.CommandText = loc_strSQL
 
         Try
+            If conn.State <> ConnectionState.Open Then
+                conn.Open()
+            End If
             Dim reader As SqlDataReader = MyCommand.ExecuteReader()
+            reader.Close()
         Catch ex As Exception
             locVer_isDatabaseConnected_ErrorMsg = Err.Description
             GET_isTableExist = False

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The public calls of DatabaseClass_MySql, _PostgreSql and _SQLSERVER, each on a fresh instance
-''' as MainService uses them.
+''' as MainService uses them, and all on one instance in a row.
 ''' </summary>
 Public Class DatabaseClassTests
 
@@ -85,8 +85,29 @@ Public Class DatabaseClassTests
     End Sub
 
     <Theory>
+    <InlineData("MYSQL")>
+    <InlineData("POSTGRESQL")>
+    <InlineData("SQL SERVER")>
+    Public Sub OneInstanceServesEveryCallAfterTheOneBefore(type As String)
+        Dim table = "reuse_" & type.Replace(" ", "")
+        MakeTable(type, table)
+        Dim db As Object = Open(type)
+        Assert.True(db.Global_InsertReturnSTATUS("INSERT INTO " & table & " (id, code, d) VALUES (1, 'a', '2024-03-05 13:45:10')"))
+        Assert.True(db.Global_ExecuteNonQueryReturnSTATUS("INSERT INTO " & table & " (code) VALUES ('b')"))
+        Assert.True(db.Global_UpdateReturnSTATUS("UPDATE " & table & " SET code = 'c' WHERE id IS NULL"))
+        Assert.Equal("05/03/2024", db.GET_ValueFromTable_Date("SELECT d FROM " & table & " WHERE id = 1", False))
+        Assert.Equal(2L, CLng(db.GET_ValueFromTable_Number("SELECT COUNT(*) FROM " & table)))
+        Assert.Equal("1", db.GET_ValueFromTable_List_Numbers("SELECT id FROM " & table & " ORDER BY code"))
+        Assert.True(db.GET_isTableExist("SELECT * FROM " & table))
+        Assert.Equal("13:45:10", db.GET_ValueFromTable_Time("SELECT d FROM " & table & " WHERE id = 1"))
+        Assert.True(db.Global_DeleteReturnTrueFalse("DELETE FROM " & table & " WHERE id = 1"))
+        Assert.Equal({"|c"}, Rows(type, "SELECT id, code FROM " & table))
+    End Sub
+
+    <Theory>
     <InlineData("POSTGRESQL", "id SERIAL PRIMARY KEY, code text", "id")>
-    <InlineData("SQL SERVER", "id int IDENTITY(1,1) PRIMARY KEY, code nvarchar(20)", "")>
+    <InlineData("SQL SERVER", "id int IDENTITY(1,1) PRIMARY KEY, code nvarchar(20)", "id")>
+    <InlineData("MYSQL", "id int AUTO_INCREMENT PRIMARY KEY, code varchar(20)", "id")>
     Public Sub InsertReturnsTheNewIdentity(type As String, columns As String, returning As String)
         Dim table = "ident_" & type.Replace(" ", "")
         Exec(type, "DROP TABLE IF EXISTS " & table)

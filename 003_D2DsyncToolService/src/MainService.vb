@@ -303,25 +303,25 @@ Public Class MainService
                                     ReDim Preserve tmp_FieldName_00(locRowIndex)
                                     tmp_FieldName_00(locRowIndex) = ""
                                     ReDim Preserve tmp_FieldName_01(locRowIndex)
-                                    tmp_FieldName_01(locRowIndex) = ""
+                                    tmp_FieldName_01(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_02(locRowIndex)
-                                    tmp_FieldName_02(locRowIndex) = ""
+                                    tmp_FieldName_02(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_03(locRowIndex)
-                                    tmp_FieldName_03(locRowIndex) = ""
+                                    tmp_FieldName_03(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_04(locRowIndex)
-                                    tmp_FieldName_04(locRowIndex) = ""
+                                    tmp_FieldName_04(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_05(locRowIndex)
-                                    tmp_FieldName_05(locRowIndex) = ""
+                                    tmp_FieldName_05(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_06(locRowIndex)
-                                    tmp_FieldName_06(locRowIndex) = ""
+                                    tmp_FieldName_06(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_07(locRowIndex)
-                                    tmp_FieldName_07(locRowIndex) = ""
+                                    tmp_FieldName_07(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_08(locRowIndex)
-                                    tmp_FieldName_08(locRowIndex) = ""
+                                    tmp_FieldName_08(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_09(locRowIndex)
-                                    tmp_FieldName_09(locRowIndex) = ""
+                                    tmp_FieldName_09(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_10(locRowIndex)
-                                    tmp_FieldName_10(locRowIndex) = ""
+                                    tmp_FieldName_10(locRowIndex) = Nothing
                                     '## ADD EMPTY ARRAYS ##
 
                                     Try
@@ -330,7 +330,8 @@ Public Class MainService
                                                 ' Item is looked up by the configured name, so the
                                                 ' sequence field and each field must be plain column
                                                 ' names as the reader reports them. An expression or
-                                                ' alias fails the lookup, is logged, and leaves "".
+                                                ' alias fails the lookup, is logged, and leaves the
+                                                ' slot empty.
                                                 ' Trim converts the value to a string and drops
                                                 ' leading and trailing spaces, so numbers and dates
                                                 ' are stored in their string form and padded text
@@ -343,8 +344,8 @@ Public Class MainService
                                     End Try
 
                                     ' Each column has its own Try. One failing column logs an
-                                    ' error and leaves "" for that column only; the row is still
-                                    ' kept, counted and inserted.
+                                    ' error and leaves Nothing (written as null) for that column
+                                    ' only; the row is still kept, counted and inserted.
                                     Try
                                         If Trim(global_SourceDB_01_FieldName_01) <> "" Then
                                             If IsDBNull(myReader.Item(global_SourceDB_01_FieldName_01)) = False Then
@@ -567,25 +568,25 @@ Public Class MainService
                                     ReDim Preserve tmp_FieldName_00(locRowIndex)
                                     tmp_FieldName_00(locRowIndex) = ""
                                     ReDim Preserve tmp_FieldName_01(locRowIndex)
-                                    tmp_FieldName_01(locRowIndex) = ""
+                                    tmp_FieldName_01(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_02(locRowIndex)
-                                    tmp_FieldName_02(locRowIndex) = ""
+                                    tmp_FieldName_02(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_03(locRowIndex)
-                                    tmp_FieldName_03(locRowIndex) = ""
+                                    tmp_FieldName_03(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_04(locRowIndex)
-                                    tmp_FieldName_04(locRowIndex) = ""
+                                    tmp_FieldName_04(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_05(locRowIndex)
-                                    tmp_FieldName_05(locRowIndex) = ""
+                                    tmp_FieldName_05(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_06(locRowIndex)
-                                    tmp_FieldName_06(locRowIndex) = ""
+                                    tmp_FieldName_06(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_07(locRowIndex)
-                                    tmp_FieldName_07(locRowIndex) = ""
+                                    tmp_FieldName_07(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_08(locRowIndex)
-                                    tmp_FieldName_08(locRowIndex) = ""
+                                    tmp_FieldName_08(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_09(locRowIndex)
-                                    tmp_FieldName_09(locRowIndex) = ""
+                                    tmp_FieldName_09(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_10(locRowIndex)
-                                    tmp_FieldName_10(locRowIndex) = ""
+                                    tmp_FieldName_10(locRowIndex) = Nothing
                                     '## ADD EMPTY ARRAYS ##
 
                                     Try
@@ -808,25 +809,25 @@ Public Class MainService
                                     ReDim Preserve tmp_FieldName_00(locRowIndex)
                                     tmp_FieldName_00(locRowIndex) = ""
                                     ReDim Preserve tmp_FieldName_01(locRowIndex)
-                                    tmp_FieldName_01(locRowIndex) = ""
+                                    tmp_FieldName_01(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_02(locRowIndex)
-                                    tmp_FieldName_02(locRowIndex) = ""
+                                    tmp_FieldName_02(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_03(locRowIndex)
-                                    tmp_FieldName_03(locRowIndex) = ""
+                                    tmp_FieldName_03(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_04(locRowIndex)
-                                    tmp_FieldName_04(locRowIndex) = ""
+                                    tmp_FieldName_04(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_05(locRowIndex)
-                                    tmp_FieldName_05(locRowIndex) = ""
+                                    tmp_FieldName_05(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_06(locRowIndex)
-                                    tmp_FieldName_06(locRowIndex) = ""
+                                    tmp_FieldName_06(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_07(locRowIndex)
-                                    tmp_FieldName_07(locRowIndex) = ""
+                                    tmp_FieldName_07(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_08(locRowIndex)
-                                    tmp_FieldName_08(locRowIndex) = ""
+                                    tmp_FieldName_08(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_09(locRowIndex)
-                                    tmp_FieldName_09(locRowIndex) = ""
+                                    tmp_FieldName_09(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_10(locRowIndex)
-                                    tmp_FieldName_10(locRowIndex) = ""
+                                    tmp_FieldName_10(locRowIndex) = Nothing
                                     '## ADD EMPTY ARRAYS ##
 
                                     Try
@@ -1047,25 +1048,25 @@ Public Class MainService
                                     ReDim Preserve tmp_FieldName_00(locRowIndex)
                                     tmp_FieldName_00(locRowIndex) = ""
                                     ReDim Preserve tmp_FieldName_01(locRowIndex)
-                                    tmp_FieldName_01(locRowIndex) = ""
+                                    tmp_FieldName_01(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_02(locRowIndex)
-                                    tmp_FieldName_02(locRowIndex) = ""
+                                    tmp_FieldName_02(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_03(locRowIndex)
-                                    tmp_FieldName_03(locRowIndex) = ""
+                                    tmp_FieldName_03(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_04(locRowIndex)
-                                    tmp_FieldName_04(locRowIndex) = ""
+                                    tmp_FieldName_04(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_05(locRowIndex)
-                                    tmp_FieldName_05(locRowIndex) = ""
+                                    tmp_FieldName_05(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_06(locRowIndex)
-                                    tmp_FieldName_06(locRowIndex) = ""
+                                    tmp_FieldName_06(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_07(locRowIndex)
-                                    tmp_FieldName_07(locRowIndex) = ""
+                                    tmp_FieldName_07(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_08(locRowIndex)
-                                    tmp_FieldName_08(locRowIndex) = ""
+                                    tmp_FieldName_08(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_09(locRowIndex)
-                                    tmp_FieldName_09(locRowIndex) = ""
+                                    tmp_FieldName_09(locRowIndex) = Nothing
                                     ReDim Preserve tmp_FieldName_10(locRowIndex)
-                                    tmp_FieldName_10(locRowIndex) = ""
+                                    tmp_FieldName_10(locRowIndex) = Nothing
                                     '## ADD EMPTY ARRAYS ##
 
                                     Try
@@ -1839,9 +1840,8 @@ Public Class MainService
     Private Function getValuesSQL_DB01Target_Where(locIndex As Integer) As String
 
         ' Builds the duplicate check from every non-blank target slot as col=N'value', joined with
-        ' AND, for example code=N'A1' AND name=N'it''s'. A Nothing value gives "col is null". Rows
-        ' from the read loop hold "" instead of Nothing for a NULL source column, so such a column
-        ' is compared against N''.
+        ' AND, for example code=N'A1' AND name=N'it''s'. A Nothing value, which is what the read
+        ' loop holds for a NULL source column, gives "col is null".
         Dim locSQL As String = ""
 
         If Trim(global_TargetDB_01_FieldName_01) <> "" Then
@@ -2013,7 +2013,7 @@ Public Class MainService
 
         ' Produces the VALUES list in the same slot order and with the same blank-slot skipping as
         ' getFieldsSQL_01_TargetDB, so the nth column gets the nth value. Example:
-        ' N'A1',N'it''s',N''. A source NULL arrives here as "" and is written as N'', not null.
+        ' N'A1',N'it''s',null. A source NULL arrives here as Nothing and is written as null.
         Dim locSQL As String = ""
 
         If Trim(global_TargetDB_01_FieldName_01) <> "" Then
@@ -2208,14 +2208,16 @@ Public Class MainService
 
                 locValuesSQL = getValuesSQL_DB01Target(locX)
                 If doInsertNow_TargetDB_01(locFieldsSQL, locValuesSQL, locValuesSQL_Where) = True Then
-                    ' The saved sequence is the one from the last row that reported success, not
-                    ' the largest in the batch. Rows arrive ordered by the sequence column, so
-                    ' when every row succeeds this is the batch maximum. A row that failed before
-                    ' a later success ends up below the new value, and the next query, which asks
-                    ' only for greater values, does not read it again. CLng rounds to even, so
-                    ' "15.5" gives 16 and "14.5" gives 14. A value outside the Long range throws,
-                    ' and the catch below logs it without saving any sequence for the batch.
+                    ' The saved sequence is the one from the last row that reported success. Rows
+                    ' arrive ordered by the sequence column, so when every row succeeds this is
+                    ' the batch maximum. CLng rounds to even, so "15.5" gives 16 and "14.5" gives
+                    ' 14. A value outside the Long range throws, and the catch below logs it
+                    ' without saving any sequence for the batch.
                     locLastSequence = CLng(Val(tmp_FieldName_00(locX)))
+                Else
+                    ' A failed row ends the batch, so the saved sequence stays below it and the
+                    ' next run reads it and the rows after it again.
+                    Exit For
                 End If
 
             Next

@@ -86,6 +86,21 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub FailedRowIsReadAgainAndANullArrivesAsNull()
+        CreateTable("MYSQL", "retry_src")
+        Exec("MYSQL", "DROP TABLE IF EXISTS retry_tgt")
+        Exec("MYSQL", "CREATE TABLE retry_tgt (code varchar(2), name varchar(50))")
+        Exec("MYSQL", "INSERT INTO retry_src (seq, code, name) VALUES (1, 'E1', NULL), (2, 'E22', 'too long'), (3, 'E3', 'three')")
+
+        Using service As New ServiceRun("MYSQL", "retry_src", "MYSQL", "retry_tgt")
+            Dim runs = service.WaitForRuns(2)
+            Assert.All(runs, Sub(r) Assert.Contains(r, Function(l) l.Contains("Data too long for column 'code'")))
+            Assert.Equal({"E1|1"}, Rows("MYSQL", "SELECT code, name IS NULL FROM retry_tgt"))
+            Assert.Equal("1", service.Config("Source Database 01", "Last Sequence"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub IniFileKeepsOtherSectionsAndKeysThroughLoadAndSave()
         Dim file = Path.GetTempFileName()
         IO.File.WriteAllText(file, "[One]" & vbCrLf & "a=1" & vbCrLf & "b = two words" & vbCrLf & "[Two]" & vbCrLf & "c=" & vbCrLf)

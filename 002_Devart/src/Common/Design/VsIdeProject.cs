@@ -254,7 +254,7 @@ namespace Devart.Common.Design {
 		}
 
 		public override int GetHashCode() {
-			return base.GetHashCode();
+			return project.GetHashCode();
 		}
 
 		public IIdeProjectItem GetWebAppCodeFolder() {

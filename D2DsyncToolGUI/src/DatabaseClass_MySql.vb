@@ -129,9 +129,7 @@ Public Class DatabaseClass_MySql
             If conn.State <> ConnectionState.Open Then conn.Open()
             objCommand.ExecuteNonQuery()
             Global_InsertReturnIDENTITY = Convert.ToInt32(objCommand.LastInsertedId)
-            Dim RetVAL = Global_InsertReturnIDENTITY
             conn.Close()
-            Global_InsertReturnIDENTITY = RetVAL
         Catch ex As Exception
             locVer_isDatabaseConnected_ErrorMsg = Err.Description
             conn.Close()
@@ -162,7 +160,7 @@ Public Class DatabaseClass_MySql
                 If Not IsDBNull(MyDataReader(0)) Then
                     ' Val keeps only the leading number, so "12abc" gives 12 and text with no
                     ' leading number gives 0.
-                    ret_value = CLng(Val(MyDataReader(0)))
+                    ret_value = Val(MyDataReader(0))
                     MyDataReader.Close()
                     GET_ValueFromTable_Number = ret_value
                     Exit Function
@@ -261,7 +259,7 @@ Public Class DatabaseClass_MySql
                         ret_value = CStr(MyDataReader(0))
                     Else
                         ' Values are joined with "@", so rows 3, 7 and 9 give "3@7@9".
-                        ret_value = CStr(ret_value & "@" & MyDataReader(0))
+                        ret_value = ret_value & "@" & MyDataReader(0)
                     End If
                     MaxRowCheck = MaxRowCheck + 1
                 Else

@@ -182,10 +182,7 @@ Public Class DatabaseClass_OLE
             ' which lands in the Catch and gives 0. Since 0 also means failure, a real key of 0
             ' can't be told apart from an error.
             iReturn = Convert.ToInt32(cmd.Parameters("id").Value)
-
-            Dim loc_iReturn As Integer = iReturn
             conn.Close()
-            iReturn = loc_iReturn
         Catch ex As Exception
             locVer_isDatabaseConnected_ErrorMsg = Err.Description
             conn.Close()
@@ -196,9 +193,7 @@ Public Class DatabaseClass_OLE
 
     Function GET_ValueFromTable_Number(ByVal loc_strSQL As String) As Long
         'MAKE SURE you pass in one field that is cast technically into a long or a number
-        Dim loc_ReturnThisIfNull As Long
-        loc_ReturnThisIfNull = 0
-        GET_ValueFromTable_Number = loc_ReturnThisIfNull
+        GET_ValueFromTable_Number = 0
         Dim GET_MemberRecord As OleDbDataReader
         Dim oleCmd As OleDbCommand
         oleCmd = New OleDbCommand

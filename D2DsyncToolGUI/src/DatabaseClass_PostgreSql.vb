@@ -224,8 +224,7 @@ Public Class DatabaseClass_PostgreSql
         Try
             ret = Cmd.ExecuteReader()
         Catch ex As Exception
-            Value = "error-Table or view not found in DB!."
-            Return Value
+            Return "error-Table or view not found in DB!."
         End Try
 
 
@@ -271,8 +270,7 @@ Public Class DatabaseClass_PostgreSql
         Try
             ret = Cmd.ExecuteReader()
         Catch ex As Exception
-            Value = ""
-            Return Value
+            Return ""
         End Try
 
 
@@ -418,8 +416,7 @@ Public Class DatabaseClass_PostgreSql
         Try
             ret = Cmd.ExecuteReader()
         Catch ex As Exception
-            Value = "error-Table or view not found in DB!."
-            Return Value
+            Return "error-Table or view not found in DB!."
         End Try
 
 

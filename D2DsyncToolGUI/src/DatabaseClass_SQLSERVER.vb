@@ -143,13 +143,9 @@ Public Class DatabaseClass_SQLSERVER
             End If
             MyCommand.ExecuteNonQuery()
 
-            Dim locStr_sql As String
-
             ' @@Identity is the last identity value made in this connection's session in any
             ' table, including by triggers the insert fires.
-            locStr_sql = "Select @@Identity"
-
-            MyCommand.CommandText = locStr_sql
+            MyCommand.CommandText = "Select @@Identity"
             Dim loc_return_id = MyCommand.ExecuteScalar()
 
             conn.Close()
@@ -449,8 +445,6 @@ Public Class DatabaseClass_SQLSERVER
             If GET_ValueFromTable_String_FromLoop = "" Then
                 GET_ValueFromTable_String_FromLoop = loc_ReturnThisIfNull
                 Exit Function
-            Else
-                GET_ValueFromTable_String_FromLoop = GET_ValueFromTable_String_FromLoop
             End If
 
         Catch ex As Exception

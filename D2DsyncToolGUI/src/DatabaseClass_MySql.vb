@@ -142,16 +142,16 @@ Public Class DatabaseClass_MySql
 
     Public Function GET_ValueFromTable_Number(ByVal loc_strSQL As String) As Int64
         Dim MyDataReader As MySqlDataReader
-        Dim MYSQL As New MySqlCommand
+        Dim objCommand As New MySqlCommand
         Dim ret_value As Int64 = 0
 
         If conn.State <> ConnectionState.Open Then conn.Open()
 
-        MYSQL.Connection = conn
-        MYSQL.CommandText = loc_strSQL
+        objCommand.Connection = conn
+        objCommand.CommandText = loc_strSQL
         ' The query runs outside the Try, so a bad query raises to the caller instead of returning
         ' 0.
-        MyDataReader = MYSQL.ExecuteReader
+        MyDataReader = objCommand.ExecuteReader
 
         Try
             ' Only the first row is used. Returning from inside the loop closes the reader but
@@ -187,14 +187,14 @@ Public Class DatabaseClass_MySql
 
         If conn.State <> ConnectionState.Open Then conn.Open()
 
-        Dim MYSQL As New MySqlCommand
-        MYSQL.Connection = conn
-        MYSQL.CommandText = loc_strSQL
+        Dim objCommand As New MySqlCommand
+        objCommand.Connection = conn
+        objCommand.CommandText = loc_strSQL
 
         Dim MyDataReader As MySqlDataReader
 
         Try
-            MyDataReader = MYSQL.ExecuteReader()
+            MyDataReader = objCommand.ExecuteReader()
         Catch ex As Exception
             ' This sentinel text comes back for any query failure, and the connection stays open.
             GET_ValueFromTable_String = "error-Table or view not found in DB!."
@@ -233,17 +233,17 @@ Public Class DatabaseClass_MySql
 
     Public Function GET_ValueFromTable_List_Numbers(ByVal loc_strSQL As String) As String
         Dim MyDataReader As MySqlDataReader
-        Dim MYSQL As New MySqlCommand
+        Dim objCommand As New MySqlCommand
         Dim ret_value As String = ""
 
 
         If conn.State <> ConnectionState.Open Then conn.Open()
 
-        MYSQL.Connection = conn
-        MYSQL.CommandText = loc_strSQL
+        objCommand.Connection = conn
+        objCommand.CommandText = loc_strSQL
 
         Try
-            MyDataReader = MYSQL.ExecuteReader
+            MyDataReader = objCommand.ExecuteReader
 
         Catch ex As Exception
             GET_ValueFromTable_List_Numbers = ""
@@ -252,7 +252,7 @@ Public Class DatabaseClass_MySql
 
 
         Try
-            Dim MaxRowCheck As Int32 = 0
+            Dim RowCount As Int32 = 0
             While MyDataReader.Read()
                 If Not IsDBNull(MyDataReader(0)) Then
                     If ret_value = "" Then
@@ -261,7 +261,7 @@ Public Class DatabaseClass_MySql
                         ' Values are joined with "@", so rows 3, 7 and 9 give "3@7@9".
                         ret_value = ret_value & "@" & MyDataReader(0)
                     End If
-                    MaxRowCheck = MaxRowCheck + 1
+                    RowCount = RowCount + 1
                 Else
                     ' A null value stops the read and returns the values collected so far.
                     MyDataReader.Close()
@@ -296,13 +296,13 @@ Public Class DatabaseClass_MySql
         End If
 
 
-        Dim MYSQL As New MySqlCommand
+        Dim objCommand As New MySqlCommand
         If conn.State <> ConnectionState.Open Then conn.Open()
 
-        MYSQL.Connection = conn
-        MYSQL.CommandText = loc_strSQL
+        objCommand.Connection = conn
+        objCommand.CommandText = loc_strSQL
 
-        MyDataReader = MYSQL.ExecuteReader
+        MyDataReader = objCommand.ExecuteReader
 
         Try
             ' Every row is read and the last one decides the result.
@@ -334,7 +334,7 @@ Public Class DatabaseClass_MySql
 
     Public Function GET_ValueFromTable_Time(ByVal loc_strSQL As String) As String
         Dim MyDataReader As MySqlDataReader
-        Dim MYSQL As New MySqlCommand
+        Dim objCommand As New MySqlCommand
         ' With no rows, or a null in the last row, the result is the full current date and time
         ' rather than just "HH:mm:ss".
         Dim ret_value As String = CStr(Date.Now)
@@ -342,9 +342,9 @@ Public Class DatabaseClass_MySql
 
         If conn.State <> ConnectionState.Open Then conn.Open()
 
-        MYSQL.Connection = conn
-        MYSQL.CommandText = loc_strSQL
-        MyDataReader = MYSQL.ExecuteReader
+        objCommand.Connection = conn
+        objCommand.CommandText = loc_strSQL
+        MyDataReader = objCommand.ExecuteReader
 
         Try
             While MyDataReader.Read()
@@ -385,15 +385,15 @@ Public Class DatabaseClass_MySql
         '---RUN Return a list of string values from the Query
         Dim MyDataReader As MySqlDataReader
         Dim ret_value As String = ""
-        Dim MYSQL As New MySqlCommand
+        Dim objCommand As New MySqlCommand
 
         If conn.State <> ConnectionState.Open Then conn.Open()
 
-        MYSQL.Connection = conn
-        MYSQL.CommandText = loc_strSQL
+        objCommand.Connection = conn
+        objCommand.CommandText = loc_strSQL
 
         Try
-            MyDataReader = MYSQL.ExecuteReader
+            MyDataReader = objCommand.ExecuteReader
         Catch ex As Exception
             GET_ValueFromTable_String_FromLoop = "error-Table or view not found in DB!."
             Exit Function
@@ -442,16 +442,16 @@ Public Class DatabaseClass_MySql
     End Function
 
     Public Function GET_isTableExist(ByVal loc_strSQL As String) As Boolean
-        Dim MYSQL As New MySqlCommand
+        Dim objCommand As New MySqlCommand
         ' The message is cleared first so that it only reflects this check.
         locVer_isDatabaseConnected_ErrorMsg = ""
 
-        MYSQL.Connection = conn
-        MYSQL.CommandText = loc_strSQL
+        objCommand.Connection = conn
+        objCommand.CommandText = loc_strSQL
 
         Try
             If conn.State <> ConnectionState.Open Then conn.Open()
-            MYSQL.ExecuteReader().Close()
+            objCommand.ExecuteReader().Close()
         Catch ex As Exception
             locVer_isDatabaseConnected_ErrorMsg = Err.Description
             GET_isTableExist = False

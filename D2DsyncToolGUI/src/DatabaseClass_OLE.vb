@@ -194,7 +194,7 @@ Public Class DatabaseClass_OLE
     Function GET_ValueFromTable_Number(ByVal loc_strSQL As String) As Long
         'MAKE SURE you pass in one field that is cast technically into a long or a number
         GET_ValueFromTable_Number = 0
-        Dim GET_MemberRecord As OleDbDataReader
+        Dim reader As OleDbDataReader
         Dim oleCmd As OleDbCommand
         oleCmd = New OleDbCommand
         oleCmd.Connection = conn
@@ -204,29 +204,29 @@ Public Class DatabaseClass_OLE
         If conn.State <> ConnectionState.Open Then
             conn.Open()
         End If
-        GET_MemberRecord = oleCmd.ExecuteReader
+        reader = oleCmd.ExecuteReader
         Try
-            While GET_MemberRecord.Read()
-                If Not IsDBNull(GET_MemberRecord.Item(0)) Then
+            While reader.Read()
+                If Not IsDBNull(reader.Item(0)) Then
                     ' Val reads the leading number with a period as the decimal mark ("12abc"
                     ' gives 12, "abc" gives 0). Its Double is rounded into the Long, so "3.7"
                     ' gives 4.
-                    GET_ValueFromTable_Number = Val(GET_MemberRecord.Item(0))
+                    GET_ValueFromTable_Number = Val(reader.Item(0))
                     ' Only the reader is closed on the two first-row returns; conn stays open.
-                    GET_MemberRecord.Close()
+                    reader.Close()
                     Return GET_ValueFromTable_Number
                 Else
                     GET_ValueFromTable_Number = 0
-                    GET_MemberRecord.Close()
+                    reader.Close()
                     Return GET_ValueFromTable_Number
                 End If
             End While
-            GET_MemberRecord.Close()
+            reader.Close()
             conn.Close()
             Return GET_ValueFromTable_Number
         Catch ex As Exception
             conn.Close()
-            GET_MemberRecord.Close()
+            reader.Close()
             Return 0
         End Try
     End Function
@@ -236,38 +236,38 @@ Public Class DatabaseClass_OLE
         If conn.State <> ConnectionState.Open Then
             conn.Open()
         End If
-        Dim GET_MemberRecord As OleDbDataReader
+        Dim reader As OleDbDataReader
         Dim oleCmd As OleDbCommand
         oleCmd = New OleDbCommand
         oleCmd.Connection = conn
         oleCmd.CommandText = loc_strSQL
         Try
-            GET_MemberRecord = oleCmd.ExecuteReader
+            reader = oleCmd.ExecuteReader
         Catch ex As Exception
             ' The caller gets this fixed text, not loc_ReturnThisIfNull, and conn is left open.
             Return "error-Table or view not found in DB!."
         End Try
 
         Try
-            While GET_MemberRecord.Read()
-                If Not IsDBNull(GET_MemberRecord.Item(0)) Then
+            While reader.Read()
+                If Not IsDBNull(reader.Item(0)) Then
                     ' Only the first row decides the result; later rows are never read.
-                    GET_ValueFromTable_String = GET_MemberRecord.Item(0)
-                    GET_MemberRecord.Close()
+                    GET_ValueFromTable_String = reader.Item(0)
+                    reader.Close()
                     conn.Close()
                     Return GET_ValueFromTable_String
                 Else
                     GET_ValueFromTable_String = loc_ReturnThisIfNull
-                    GET_MemberRecord.Close()
+                    reader.Close()
                     conn.Close()
                     Return GET_ValueFromTable_String
                 End If
             End While
-            GET_MemberRecord.Close()
+            reader.Close()
             conn.Close()
             GET_ValueFromTable_String = loc_ReturnThisIfNull
         Catch ex As Exception
-            GET_MemberRecord.Close()
+            reader.Close()
             conn.Close()
             GET_ValueFromTable_String = loc_ReturnThisIfNull
         End Try
@@ -285,13 +285,13 @@ Public Class DatabaseClass_OLE
         If conn.State <> ConnectionState.Open Then
             conn.Open()
         End If
-        Dim GET_MemberRecord As OleDbDataReader
+        Dim reader As OleDbDataReader
         Dim oleCmd As OleDbCommand
         oleCmd = New OleDbCommand
         oleCmd.Connection = conn
         oleCmd.CommandText = loc_strSQL
         Try
-            GET_MemberRecord = oleCmd.ExecuteReader
+            reader = oleCmd.ExecuteReader
         Catch ex As Exception
             Return ""
         End Try
@@ -300,27 +300,27 @@ Public Class DatabaseClass_OLE
             Dim counter As Integer
             counter = 0
 
-            While GET_MemberRecord.Read()
-                If Not IsDBNull(GET_MemberRecord.Item(0)) Then
+            While reader.Read()
+                If Not IsDBNull(reader.Item(0)) Then
                     If loc_Return = "" Then
-                        loc_Return = GET_MemberRecord.Item(0)
+                        loc_Return = reader.Item(0)
                     Else
                         ' Example: rows 5, 7, 9 give "5@7@9".
-                        loc_Return = loc_Return & "@" & GET_MemberRecord.Item(0)
+                        loc_Return = loc_Return & "@" & reader.Item(0)
                     End If
                     counter = counter + 1
                 Else
                     ' A DBNull row ends the list here and returns what was gathered so far.
-                    GET_MemberRecord.Close()
+                    reader.Close()
                     conn.Close()
                     Return loc_Return 'exit the entire function now
                 End If
             End While
-            GET_MemberRecord.Close()
+            reader.Close()
             conn.Close()
             Return loc_Return
         Catch ex As Exception
-            GET_MemberRecord.Close()
+            reader.Close()
             conn.Close()
             Return loc_Return 'exit the entire function now
         End Try
@@ -338,7 +338,7 @@ Public Class DatabaseClass_OLE
         Else
             GET_ValueFromTable_Date = "01/01/1990"
         End If
-        Dim GET_MemberRecord As OleDbDataReader
+        Dim reader As OleDbDataReader
         Dim oleCmd As OleDbCommand
         oleCmd = New OleDbCommand
         oleCmd.Connection = conn
@@ -348,14 +348,14 @@ Public Class DatabaseClass_OLE
         If conn.State <> ConnectionState.Open Then
             conn.Open()
         End If
-        GET_MemberRecord = oleCmd.ExecuteReader
+        reader = oleCmd.ExecuteReader
         Try
             ' Every row overwrites the result, so the last row wins, not the first.
-            While GET_MemberRecord.Read()
-                If Not IsDBNull(GET_MemberRecord.Item(0)) Then
+            While reader.Read()
+                If Not IsDBNull(reader.Item(0)) Then
                     ' In a .NET format string "/" is the culture's date separator, so some
                     ' cultures give dots or dashes instead of slashes.
-                    GET_ValueFromTable_Date = Format(Convert.ToDateTime(GET_MemberRecord.Item(0)), "dd/MM/yyyy")
+                    GET_ValueFromTable_Date = Format(Convert.ToDateTime(reader.Item(0)), "dd/MM/yyyy")
                 Else
                     If loc_ReturnNowIfNull = True Then
                         GET_ValueFromTable_Date = (Date.Now)
@@ -377,7 +377,7 @@ Public Class DatabaseClass_OLE
         'MAKE SURE you pass in one field that is cast technically into text so not to lose formating!
 
         GET_ValueFromTable_Time = (Date.Now)
-        Dim GET_MemberRecord As OleDbDataReader
+        Dim reader As OleDbDataReader
         Dim oleCmd As OleDbCommand
         oleCmd = New OleDbCommand
         oleCmd.Connection = conn
@@ -387,14 +387,14 @@ Public Class DatabaseClass_OLE
         If conn.State <> ConnectionState.Open Then
             conn.Open()
         End If
-        GET_MemberRecord = oleCmd.ExecuteReader
+        reader = oleCmd.ExecuteReader
         Try
-            While GET_MemberRecord.Read()
-                If Not IsDBNull(GET_MemberRecord.Item(0)) Then
+            While reader.Read()
+                If Not IsDBNull(reader.Item(0)) Then
                     ' Text that can't be parsed as a date under the current culture throws and
                     ' falls to the Catch, giving Date.Now. In the format ":" is the culture's time
                     ' separator. Every row overwrites the result, so the last row wins.
-                    GET_ValueFromTable_Time = Format(Convert.ToDateTime(GET_MemberRecord.Item(0)), "HH:mm:ss")
+                    GET_ValueFromTable_Time = Format(Convert.ToDateTime(reader.Item(0)), "HH:mm:ss")
                 Else
                     GET_ValueFromTable_Time = (Date.Now)
                 End If
@@ -435,46 +435,46 @@ Public Class DatabaseClass_OLE
         If conn.State <> ConnectionState.Open Then
             conn.Open()
         End If
-        Dim GET_MemberRecord As OleDbDataReader
+        Dim reader As OleDbDataReader
         Dim oleCmd As OleDbCommand
         oleCmd = New OleDbCommand
         oleCmd.Connection = conn
         oleCmd.CommandText = loc_strSQL
 
         Try
-            GET_MemberRecord = oleCmd.ExecuteReader
+            reader = oleCmd.ExecuteReader
         Catch ex As Exception
             ' Same fixed error text as GET_ValueFromTable_String, not loc_ReturnThisIfNull.
             Return "error-Table or view not found in DB!."
         End Try
 
         Try
-            While GET_MemberRecord.Read()
+            While reader.Read()
                 ' DBNull rows are skipped here, whereas GET_ValueFromTable_List_Numbers stops at
                 ' the first one.
-                If Not IsDBNull(GET_MemberRecord.Item(0)) Then
+                If Not IsDBNull(reader.Item(0)) Then
                     If loc_Return = "" Then
                         ' A value that trims to "" while the result is still empty is dropped
                         ' without a separator.
-                        loc_Return = Trim(GET_MemberRecord.Item(0))
+                        loc_Return = Trim(reader.Item(0))
                     Else
                         If loc_Spliter = "" Then
                             ' Example: "a", "b" give "a,b"; with loc_Spliter "|" they give "a|b".
-                            loc_Return = loc_Return & "," & Trim(GET_MemberRecord.Item(0))
+                            loc_Return = loc_Return & "," & Trim(reader.Item(0))
                         Else
-                            loc_Return = loc_Return & loc_Spliter & Trim(GET_MemberRecord.Item(0))
+                            loc_Return = loc_Return & loc_Spliter & Trim(reader.Item(0))
                         End If
                     End If
                 End If
             End While
-            GET_MemberRecord.Close()
+            reader.Close()
             conn.Close()
             If loc_Return = "" Then
                 Return loc_ReturnThisIfNull
             End If
             GET_ValueFromTable_String_FromLoop = loc_Return
         Catch ex As Exception
-            GET_MemberRecord.Close()
+            reader.Close()
             conn.Close()
             GET_ValueFromTable_String_FromLoop = loc_ReturnThisIfNull
         End Try

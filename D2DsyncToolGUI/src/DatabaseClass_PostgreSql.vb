@@ -173,7 +173,7 @@ Public Class DatabaseClass_PostgreSql
         Dim Value As Long = 0
 
         Dim Cmd As New PgSqlCommand
-        Dim ret As PgSqlDataReader
+        Dim reader As PgSqlDataReader
 
         If conn.State <> ConnectionState.Open Then
             conn.Open()
@@ -181,27 +181,27 @@ Public Class DatabaseClass_PostgreSql
 
         Cmd.Connection = conn
         Cmd.CommandText = loc_strSQL
-        ret = Cmd.ExecuteReader()
+        reader = Cmd.ExecuteReader()
 
         Try
-            While ret.Read
-                If Not IsDBNull(ret(0)) Then
+            While reader.Read
+                If Not IsDBNull(reader(0)) Then
                     ' Val keeps only the leading numeric part of the text, so "12abc" becomes 12.
-                    Value = Val(ret(0))
-                    ret.Close()
+                    Value = Val(reader(0))
+                    reader.Close()
                     Return Value
                 Else
                     Value = 0
-                    ret.Close()
+                    reader.Close()
                     Return Value
                 End If
             End While
-            ret.Close()
+            reader.Close()
             conn.Close()
             Return Value
         Catch ex As Exception
             conn.Close()
-            ret.Close()
+            reader.Close()
             Return 0
         End Try
 
@@ -212,7 +212,7 @@ Public Class DatabaseClass_PostgreSql
     ''' </summary>
     Public Function GET_ValueFromTable_String(loc_strSQL As String, loc_ReturnThisIfNull As String) As String
         Dim Value As String = loc_ReturnThisIfNull
-        Dim ret As PgSqlDataReader
+        Dim reader As PgSqlDataReader
 
         If conn.State <> ConnectionState.Open Then
             conn.Open()
@@ -222,31 +222,31 @@ Public Class DatabaseClass_PostgreSql
         Cmd.Connection = conn
         Cmd.CommandText = loc_strSQL
         Try
-            ret = Cmd.ExecuteReader()
+            reader = Cmd.ExecuteReader()
         Catch ex As Exception
             Return "error-Table or view not found in DB!."
         End Try
 
 
         Try
-            While ret.Read
-                If Not IsDBNull(ret(0)) Then
-                    Value = ret(0)
-                    ret.Close()
+            While reader.Read
+                If Not IsDBNull(reader(0)) Then
+                    Value = reader(0)
+                    reader.Close()
                     conn.Close()
                     Return Value
                 Else
                     Value = loc_ReturnThisIfNull
-                    ret.Close()
+                    reader.Close()
                     conn.Close()
                     Return Value
                 End If
             End While
-            ret.Close()
+            reader.Close()
             conn.Close()
             Return loc_ReturnThisIfNull
         Catch ex As Exception
-            ret.Close()
+            reader.Close()
             conn.Close()
             Return loc_ReturnThisIfNull
         End Try
@@ -258,7 +258,7 @@ Public Class DatabaseClass_PostgreSql
     ''' </summary>
     Public Function GET_ValueFromTable_List_Numbers(loc_strSQL As String) As String
         Dim Value As String = ""
-        Dim ret As PgSqlDataReader
+        Dim reader As PgSqlDataReader
         Dim Cmd As New PgSqlCommand
 
         If conn.State <> ConnectionState.Open Then
@@ -268,7 +268,7 @@ Public Class DatabaseClass_PostgreSql
         Cmd.Connection = conn
         Cmd.CommandText = loc_strSQL
         Try
-            ret = Cmd.ExecuteReader()
+            reader = Cmd.ExecuteReader()
         Catch ex As Exception
             Return ""
         End Try
@@ -276,27 +276,27 @@ Public Class DatabaseClass_PostgreSql
 
         Dim LOCcount As Integer = 0
         Try
-            While ret.Read
-                If Not IsDBNull(ret(0)) Then
+            While reader.Read
+                If Not IsDBNull(reader(0)) Then
                     If Value = "" Then
-                        Value = ret(0)
+                        Value = reader(0)
                     Else
-                        Value = Value & "@" & ret(0)
+                        Value = Value & "@" & reader(0)
                     End If
                     LOCcount = LOCcount + 1
                 Else
                     ' The first NULL stops reading, and only the values collected before it are
                     ' returned.
-                    ret.Close()
+                    reader.Close()
                     conn.Close()
                     Return Value
                 End If
             End While
-            ret.Close()
+            reader.Close()
             conn.Close()
             Return Value
         Catch ex As Exception
-            ret.Close()
+            reader.Close()
             conn.Close()
             Return Value
         End Try
@@ -317,7 +317,7 @@ Public Class DatabaseClass_PostgreSql
         End If
 
         Dim Cmd As New PgSqlCommand
-        Dim ret As PgSqlDataReader
+        Dim reader As PgSqlDataReader
 
         If conn.State <> ConnectionState.Open Then
             conn.Open()
@@ -325,12 +325,12 @@ Public Class DatabaseClass_PostgreSql
 
         Cmd.Connection = conn
         Cmd.CommandText = loc_strSQL
-        ret = Cmd.ExecuteReader()
+        reader = Cmd.ExecuteReader()
 
         Try
-            While ret.Read
-                If Not IsDBNull(ret(0)) Then
-                    Value = Format(Convert.ToDateTime(ret(0)), "dd/MM/yyyy")
+            While reader.Read
+                If Not IsDBNull(reader(0)) Then
+                    Value = Format(Convert.ToDateTime(reader(0)), "dd/MM/yyyy")
                 Else
                     If loc_ReturnNowIfNull = True Then
                         Value = Date.Now()
@@ -355,7 +355,7 @@ Public Class DatabaseClass_PostgreSql
         Dim Value As String = Date.Now()
 
         Dim Cmd As New PgSqlCommand
-        Dim ret As PgSqlDataReader
+        Dim reader As PgSqlDataReader
 
         If conn.State <> ConnectionState.Open Then
             conn.Open()
@@ -363,12 +363,12 @@ Public Class DatabaseClass_PostgreSql
 
         Cmd.Connection = conn
         Cmd.CommandText = loc_strSQL
-        ret = Cmd.ExecuteReader()
+        reader = Cmd.ExecuteReader()
 
         Try
-            While ret.Read
-                If Not IsDBNull(ret(0)) Then
-                    Value = Format(Convert.ToDateTime(ret(0)), "HH:mm:ss")
+            While reader.Read
+                If Not IsDBNull(reader(0)) Then
+                    Value = Format(Convert.ToDateTime(reader(0)), "HH:mm:ss")
                 Else
                     Value = Date.Now()
                 End If
@@ -404,7 +404,7 @@ Public Class DatabaseClass_PostgreSql
     ''' </summary>
     Public Function GET_ValueFromTable_String_FromLoop(loc_strSQL As String, loc_ReturnThisIfNull As String, Optional loc_Spliter As String = "") As String
         Dim Value As String = ""
-        Dim ret As PgSqlDataReader
+        Dim reader As PgSqlDataReader
 
         If conn.State <> ConnectionState.Open Then
             conn.Open()
@@ -414,27 +414,27 @@ Public Class DatabaseClass_PostgreSql
         Cmd.Connection = conn
         Cmd.CommandText = loc_strSQL
         Try
-            ret = Cmd.ExecuteReader()
+            reader = Cmd.ExecuteReader()
         Catch ex As Exception
             Return "error-Table or view not found in DB!."
         End Try
 
 
         Try
-            While ret.Read
-                If Not IsDBNull(ret(0)) Then
+            While reader.Read
+                If Not IsDBNull(reader(0)) Then
                     If Value = "" Then
-                        Value = Trim(ret(0))
+                        Value = Trim(reader(0))
                     Else
                         If loc_Spliter = "" Then
-                            Value = Value & "," & Trim(ret(0))
+                            Value = Value & "," & Trim(reader(0))
                         Else
-                            Value = Value & loc_Spliter & Trim(ret(0))
+                            Value = Value & loc_Spliter & Trim(reader(0))
                         End If
                     End If
                 End If
             End While
-            ret.Close()
+            reader.Close()
             conn.Close()
             If Value = "" Then
                 Return loc_ReturnThisIfNull
@@ -442,7 +442,7 @@ Public Class DatabaseClass_PostgreSql
                 Return Value
             End If
         Catch ex As Exception
-            ret.Close()
+            reader.Close()
             conn.Close()
             Return loc_ReturnThisIfNull
         End Try
@@ -457,7 +457,7 @@ Public Class DatabaseClass_PostgreSql
     ''' </summary>
     Public Function GET_isTableExist(loc_strSQL As String) As Boolean
         locVer_isDatabaseConnected_ErrorMsg = ""
-        Dim ret As PgSqlDataReader
+        Dim reader As PgSqlDataReader
         Dim Cmd As New PgSqlCommand
 
         Cmd.Connection = conn
@@ -466,8 +466,8 @@ Public Class DatabaseClass_PostgreSql
             If conn.State <> ConnectionState.Open Then
                 conn.Open()
             End If
-            ret = Cmd.ExecuteReader()
-            ret.Close()
+            reader = Cmd.ExecuteReader()
+            reader.Close()
         Catch ex As Exception
             locVer_isDatabaseConnected_ErrorMsg = Err.Description
             Return False

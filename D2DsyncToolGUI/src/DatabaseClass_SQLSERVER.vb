@@ -275,7 +275,7 @@ Public Class DatabaseClass_SQLSERVER
         End Try
 
         Try
-            Dim Savepoint As Integer = 0
+            Dim RowCount As Integer = 0
 
             While reader.Read()
                 If Not (IsDBNull(reader(0))) Then
@@ -285,7 +285,7 @@ Public Class DatabaseClass_SQLSERVER
                         ReturnAsLoop = ReturnAsLoop & "@" & reader(0)
                     End If
 
-                    Savepoint = Savepoint + 1
+                    RowCount = RowCount + 1
                 Else
                     reader.Close()
                     conn.Close()

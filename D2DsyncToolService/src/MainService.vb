@@ -121,9 +121,8 @@ Public Class MainService
                     DoProcessSetDataFromSource01()
                 End If
             Catch ex As Exception
-                Dim locErrMsg As String = ex.Message
                 Try
-                    actionsLogFile("SYNCOUT", locErrMsg)
+                    actionsLogFile("SYNCOUT", ex.Message)
                 Catch ex2 As Exception
                     Threading.Thread.Sleep(10000)
                 End Try
@@ -459,11 +458,11 @@ Public Class MainService
 
                         ' The count comes from the array length, which the resizes above keep
                         ' equal to the rows kept in this run.
-                        Dim locRecoredsNumber As Integer = tmp_FieldName_01.Length
+                        Dim locRecordsNumber As Integer = tmp_FieldName_01.Length
                         Dim StopDateTime_01 As Date = Now()
                         Dim TotalTime_01 As TimeSpan = StopDateTime_01.Subtract(StartDateTime_01)
 
-                        actionsLogFile("SYNCOUT", "Read Data From Source Database Finished, Total records found in the source database is (" & locRecoredsNumber & ") in (" & TotalTime_01.TotalSeconds.ToString & " Seconds )")
+                        actionsLogFile("SYNCOUT", "Read Data From Source Database Finished, Total records found in the source database is (" & locRecordsNumber & ") in (" & TotalTime_01.TotalSeconds.ToString & " Seconds )")
 
                     End If
 
@@ -707,11 +706,11 @@ Public Class MainService
 
                         End While
 
-                        Dim locRecoredsNumber As Integer = tmp_FieldName_01.Length
+                        Dim locRecordsNumber As Integer = tmp_FieldName_01.Length
                         Dim StopDateTime_01 As Date = Now()
                         Dim TotalTime_01 As TimeSpan = StopDateTime_01.Subtract(StartDateTime_01)
 
-                        actionsLogFile("SYNCOUT", "Read Data From Source Database Finished, Total records found in the source database is (" & locRecoredsNumber & ") in (" & TotalTime_01.TotalSeconds.ToString & " Seconds )")
+                        actionsLogFile("SYNCOUT", "Read Data From Source Database Finished, Total records found in the source database is (" & locRecordsNumber & ") in (" & TotalTime_01.TotalSeconds.ToString & " Seconds )")
 
                     End If
 
@@ -948,11 +947,11 @@ Public Class MainService
 
                         End While
 
-                        Dim locRecoredsNumber As Integer = tmp_FieldName_01.Length
+                        Dim locRecordsNumber As Integer = tmp_FieldName_01.Length
                         Dim StopDateTime_01 As Date = Now()
                         Dim TotalTime_01 As TimeSpan = StopDateTime_01.Subtract(StartDateTime_01)
 
-                        actionsLogFile("SYNCOUT", "Read Data From Source Database Finished, Total records found in the source database is (" & locRecoredsNumber & ") in (" & TotalTime_01.TotalSeconds.ToString & " Seconds )")
+                        actionsLogFile("SYNCOUT", "Read Data From Source Database Finished, Total records found in the source database is (" & locRecordsNumber & ") in (" & TotalTime_01.TotalSeconds.ToString & " Seconds )")
 
                     End If
 
@@ -1187,11 +1186,11 @@ Public Class MainService
 
                         End While
 
-                        Dim locRecoredsNumber As Integer = tmp_FieldName_01.Length
+                        Dim locRecordsNumber As Integer = tmp_FieldName_01.Length
                         Dim StopDateTime_01 As Date = Now()
                         Dim TotalTime_01 As TimeSpan = StopDateTime_01.Subtract(StartDateTime_01)
 
-                        actionsLogFile("SYNCOUT", "Read Data From Source Database Finished, Total records found in the source database is (" & locRecoredsNumber & ") in (" & TotalTime_01.TotalSeconds.ToString & " Seconds )")
+                        actionsLogFile("SYNCOUT", "Read Data From Source Database Finished, Total records found in the source database is (" & locRecordsNumber & ") in (" & TotalTime_01.TotalSeconds.ToString & " Seconds )")
 
                     End If
 
@@ -1539,7 +1538,6 @@ Public Class MainService
             End Try
 
             Dim locOutFileName As String = "log_" & locFileName & ".txt"
-            Dim ini As New IniFile()
 
             Dim locPathFile As String = locLocalDirectory & "\" & locOutFileName
             ' The first entry of a new file uses "-" as separator and later entries use " >> ".

@@ -29,7 +29,7 @@ namespace Devart.Common.Design {
 				get {
 					// Child index is 0-based outside and 1-based in DTE.
 					if (index < owner.handle.ProjectItems.Count && index >= 0)
-						return new VsIdeProjectItem((VsIdeProject)owner.Project, owner.handle.ProjectItems.Item(index + 1));
+						return new VsIdeProjectItem(owner.project, owner.handle.ProjectItems.Item(index + 1));
 					else
 						throw new IndexOutOfRangeException();
 				}
@@ -132,7 +132,7 @@ namespace Devart.Common.Design {
 			get {
 				// FileNames is 1-based; an item with no files yields an empty path.
 				if (handle.FileCount > 0)
-					return handle.get_FileNames((short)1);
+					return handle.get_FileNames(1);
 				else
 					return string.Empty;
 			}

@@ -20,7 +20,7 @@ static class Program
   [STAThread]
   static void Main()
   {
-    // 1. The package, created by its type as the host does from its registration.
+    // The package, created by its type as the host does from its registration.
     Assembly design = typeof(IdeFactory).Assembly;
     Type packageType = design.GetType("Devart.Data.PostgreSql.Vs.PgSqlDataProviderPackage");
     var product = (IVsInstalledProduct)Activator.CreateInstance(packageType, true);
@@ -31,7 +31,7 @@ static class Program
     Console.WriteLine("About box: " + name + " / " + id);
     Console.WriteLine(details);
 
-    // 2. The DDEX objects, from the factory service that the package registers.
+    // The DDEX objects, from the factory service that the package registers.
     Type factoryType = packageType.GetCustomAttributes<ProvideServiceAttribute>().First().Service;
     var factory = (DataProviderObjectFactory)Activator.CreateInstance(factoryType, true);
     var support = (DataConnectionSupport)factory.CreateObject(typeof(DataConnectionSupport));
@@ -47,7 +47,7 @@ static class Program
     var prompt = (ConnectForm)support.GetService(typeof(DataConnectionPromptDialog));
     Console.WriteLine("  Connection prompt: " + prompt.GetType().Name + " holding " + prompt.ConnectionControl.GetType().Name);
 
-    // 3. The IDE wrappers over a small solution.
+    // The IDE wrappers over a small solution.
     var dte = new Dte();
     var project = dte.AddProject("Demo", VsIdeProject.ProjectKindCSharp, "/tmp/Demo");
     project.CodeModel = new CodeModel { Language = CSharpLanguage };
@@ -101,7 +101,7 @@ static class Program
     try { ide.DisplayHelpTopic("ms-help://dotConnect"); }
     catch (NotSupportedException e) { Console.WriteLine("VsIde.DisplayHelpTopic: NotSupportedException " + e.Message); }
 
-    // 4. A component editor page.
+    // A component editor page.
     var editor = new ComponentEditorForm { Text = "Component editor", Width = 500, Height = 300 };
     var page = new Page();
     editor.Controls.Add(page);
@@ -116,7 +116,7 @@ static class Program
     while (DateTime.Now < until) { Application.DoEvents(); System.Threading.Thread.Sleep(50); }
     editor.Close();
 
-    // 5. Code types.
+    // Code types.
     var orders = new IdeCodeType(form, "Orders", "Demo.Data");
     orders.Properties.Add(new IdeCodeProperty(orders, "Id", "System.Int32"));
     Console.WriteLine("IdeCodeType: " + orders.FullName + " with " + ((IdeCodeProperty)orders.Properties[0]).Name + " : "
